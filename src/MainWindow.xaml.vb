@@ -109,9 +109,9 @@ Public Class MainWindow
     Private Sub BQuit_Click(sender As Object, e As RoutedEventArgs) Handles BQuit.Click
         ' Exit the process.
         '
-        If BStart.IsEnabled = False Then
-            ' Start is disabled while the routine runs, so the routine and the timer are stopped
-            ' before the window closes.
+        If BStop.IsEnabled = True Then
+            ' Stop is enabled only after Start was pressed, so the routine and the timer are
+            ' stopped before the window closes.
             BStop_Click(sender, e)
         End If
 
