@@ -30,7 +30,7 @@ Public Class MainWindow
         ' The timer will update the  user interface
         '
         dt = New DispatcherTimer()
-        AddHandler dt.Tick, New EventHandler(AddressOf dispatcherTimer_Tick)
+        AddHandler dt.Tick, AddressOf dispatcherTimer_Tick
         ' The timer is only set up here. It first runs when Start is pressed, and then ticks once
         ' a second.
         dt.Interval = New TimeSpan(0, 0, 1)
